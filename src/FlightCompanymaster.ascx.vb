@@ -1,0 +1,3 @@
+Public Class FlightCompanymaster
+    Inherits System.Web.UI.UserControl
+End Class
