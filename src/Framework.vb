@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Data.Common
 Imports System.IO
 
@@ -386,7 +385,7 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         Public Shared ReadOnly Property ConnectionString() As String
             Get
-                Return ConfigurationManager.ConnectionStrings("Travel_System_Centralized").ConnectionString
+                Return System.Web.Configuration.WebConfigurationManager.ConnectionStrings("Travel_System_Centralized").ConnectionString
             End Get
         End Property
 
@@ -410,7 +409,13 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
 
         ' Reader that the caller closes
         Public Function GetDataReader(ByVal sql As String, Optional ByVal values As OrderedDictionary = Nothing) As SqlDataReader
-            Return GetCommand(sql, values).ExecuteReader()
+            Dim cmd As SqlCommand = GetCommand(sql, values)
+            If Trans IsNot Nothing Then Return cmd.ExecuteReader()
+            ' Outside a transaction the reader gets a connection of its own, closed with it, so the
+            ' main connection can begin a transaction while the reader is open (EditRow)
+            cmd.Connection = New SqlConnection(ConnectionString)
+            cmd.Connection.Open()
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
 
         ' Reader closed by CloseTempDataReader

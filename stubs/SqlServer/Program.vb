@@ -8,9 +8,7 @@
 '   it takes connections.
 '
 ' Each connection opens an empty in-memory main database and attaches the file AS dbo, so
-' unqualified names, dbo.T, [dbo].[T] and dbo.T.Col all name the file's tables. Only what
-' SQLite lacks is rewritten (SqlText below): N'...' literals, SCOPE_IDENTITY() and @@IDENTITY,
-' int IDENTITY(1,1) PRIMARY KEY, and SET <option> ON|OFF statements (dropped).
+' unqualified names, dbo.T, [dbo].[T] and dbo.T.Col all name the file's tables.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -45,7 +43,6 @@ Module Program
                     Exec(cn, "COMMIT")
                 End Using
             Catch ex As Exception
-                SqliteConnection.ClearAllPools()
                 File.Delete(DbFile)
                 Console.Error.WriteLine("setting up " & DbFile & " failed: " & ex.Message)
                 Return 1
@@ -82,8 +79,9 @@ Module Program
     End Sub
 End Module
 
-' The T-SQL to SQLite step: splits a batch into statements at ";" outside literals, quoted
-' names and comments, and rewrites only the code parts.
+' Splits a batch into statements at ";" outside literals, quoted names and comments, and
+' rewrites in the code parts only what SQLite lacks: N'...' literals, SCOPE_IDENTITY() and
+' @@IDENTITY, int IDENTITY(1,1) PRIMARY KEY; SET <option> ON|OFF statements are dropped.
 Module SqlText
     Function Statements(sql As String) As List(Of String)
         Dim list As New List(Of String), cur As New StringBuilder, code As New StringBuilder

@@ -1,16 +1,16 @@
 Imports System.Net
 Imports Framework = AspNetMaker9_Travel_System_Centralized
 
-' Company_Aboutedit.aspx through the running site (About 1 of the test data)
+' Company_Aboutedit.aspx through the running site (About 1 is shown, About 4 is changed)
 Public Class EditPageTests
 
     Private Shared Function Form(ByVal title As String, ByVal sort As String) As List(Of KeyValuePair(Of String, String))
-        Return New Dictionary(Of String, String) From {{"a_edit", "U"}, {"x_AboutID", "1"}, {"x_CompanyID", "2"}, {"x_Title_Unused", title}, {"x_Sort", sort}, {"x_ApplicationIDs", "2"}}.ToList()
+        Return New Dictionary(Of String, String) From {{"a_edit", "U"}, {"x_AboutID", "4"}, {"x_CompanyID", "2"}, {"x_Title_Unused", title}, {"x_Sort", sort}, {"x_ApplicationIDs", "2"}}.ToList()
     End Function
 
     Private Shared Function Stored() As OrderedDictionary
         Using conn As New Framework.cConnection()
-            Return conn.GetRows("SELECT * FROM [dbo].[Company_About] WHERE [AboutID] = 1")(0)
+            Return conn.GetRows("SELECT * FROM [dbo].[Company_About] WHERE [AboutID] = 4")(0)
         End Using
     End Function
 
@@ -39,7 +39,7 @@ Public Class EditPageTests
     <Fact>
     Public Sub InvalidPostShowsMessagesAndChangesNothing()
         Dim before = Stored()
-        Dim html = Site.Text(Site.SignedIn().Post("Company_Aboutedit.aspx?AboutID=1", Form("", "4a")))
+        Dim html = Site.Text(Site.SignedIn().Post("Company_Aboutedit.aspx?AboutID=4", Form("", "4a")))
         Assert.Contains("Please enter required field - Title", html)
         Assert.Contains("Incorrect integer - Sort", html)
         Assert.Contains("value=""4a""", html)
@@ -49,7 +49,7 @@ Public Class EditPageTests
     <Fact>
     Public Sub ValidPostUpdatesTheRowAndItsAuditFields()
         Dim s = Site.SignedIn()
-        Dim r = s.Post("Company_Aboutedit.aspx?AboutID=1", Form("Über uns", "7"))
+        Dim r = s.Post("Company_Aboutedit.aspx?AboutID=4", Form("Über uns", "7"))
         Assert.Equal("Company_Aboutlist.aspx", Site.Location(r))
         Dim row = Stored()
         Assert.Equal("Über uns", row("Title_Unused"))
@@ -60,8 +60,8 @@ Public Class EditPageTests
         Assert.Equal(1, row("UserID_Edit"))
         Assert.True(DateTime.Now.Subtract(CDate(row("Date_Edit"))).TotalMinutes < 5)
         Assert.Equal(2, row("UserID_Add"))
-        Assert.Equal(New DateTime(2026, 1, 1, 10, 0, 0), row("Date_Add"))
-        Assert.Contains("Update succeeded", Site.Text(s.Get("Company_Aboutedit.aspx?AboutID=1")))
-        Assert.DoesNotContain("Update succeeded", Site.Text(s.Get("Company_Aboutedit.aspx?AboutID=1")))
+        Assert.Equal(New DateTime(2026, 1, 4, 10, 0, 0), row("Date_Add"))
+        Assert.Contains("Update succeeded", Site.Text(s.Get("Company_Aboutedit.aspx?AboutID=4")))
+        Assert.DoesNotContain("Update succeeded", Site.Text(s.Get("Company_Aboutedit.aspx?AboutID=4")))
     End Sub
 End Class

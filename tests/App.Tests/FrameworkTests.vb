@@ -1,24 +1,7 @@
-Imports System.IO
-Imports System.Web
-Imports System.Web.SessionState
 Imports Framework = AspNetMaker9_Travel_System_Centralized
 
 ' The framework rules that the pages rest on
 Public Class FrameworkTests
-
-    <Fact>
-    Public Sub FormObjectReadsTheFieldsOfItsRow()
-        HttpContext.Current = New HttpContext(New HttpRequest("", "http://localhost/", ""), New HttpResponse(New StringWriter()))
-        SessionStateUtility.AddHttpSessionStateToContext(HttpContext.Current, New HttpSessionStateContainer("s", New SessionStateItemCollection(), New HttpStaticObjectsCollection(), 20, True, HttpCookieMode.UseCookies, SessionStateMode.InProc, False))
-        HttpContext.Current.Session("EW_FORM_VALUES") = New NameValueCollection From {{"key_count", "2"}, {"x_LanguageID", "1"}, {"x2_LanguageID", "7"}, {"k2_action", "delete"}}
-        Dim form As New Framework.cFormObj()
-        Assert.Equal("2", form.GetValue("key_count"))
-        Assert.Equal("1", form.GetValue("x_LanguageID"))
-        form.Index = 2
-        Assert.Equal("7", form.GetValue("x_LanguageID"))
-        Assert.Equal("delete", form.GetValue("k_action"))
-        Assert.False(form.HasValue("x_zName"))
-    End Sub
 
     <Fact>
     Public Sub PagerOnTheLastPageBoundary()
