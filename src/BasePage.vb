@@ -1,6 +1,3 @@
-Imports System.Globalization
-Imports System.Text.RegularExpressions
-
 ' Base class of every page: shared ew_ functions, the globals of one request and the table objects.
 Partial Public Class AspNetMaker9_Travel_System_Centralized
     Inherits System.Web.UI.Page

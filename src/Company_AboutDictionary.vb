@@ -1,5 +1,3 @@
-Imports System.Globalization
-
 Partial Public Class AspNetMaker9_Travel_System_Centralized
 
     ' Table Company_AboutDictionary (detail of Company_About: the entry's translations)

@@ -1,7 +1,4 @@
 Imports AspNetMaker9_Travel_System_Centralized
-Imports System.Collections.Specialized
-Imports System.Data.SqlClient
-Imports System.Web
 
 Partial Public Class FlightCompanyDictionarylist
     Inherits AspNetMaker9_Travel_System_Centralized

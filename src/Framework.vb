@@ -1,6 +1,3 @@
-Imports System.Data.Common
-Imports System.IO
-
 Partial Public Class AspNetMaker9_Travel_System_Centralized
 
     ' Base of the page objects (cCompany_About_edit and the like)

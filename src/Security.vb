@@ -1,6 +1,3 @@
-Imports System.Security.Cryptography
-Imports System.Text
-
 Partial Public Class AspNetMaker9_Travel_System_Centralized
 
     ' Sign-in and the rights of the signed-in user's level (table UserLevelPermissions)

@@ -9,13 +9,6 @@
 '
 ' Each connection opens an empty in-memory main database and attaches the file AS dbo, so
 ' unqualified names, dbo.T, [dbo].[T] and dbo.T.Col all name the file's tables.
-Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Text
-Imports System.Text.RegularExpressions
-Imports System.Threading
-Imports Microsoft.Data.Sqlite
 
 Module Program
     Public DbFile As String

@@ -1,12 +1,5 @@
 ' Stand-in for SQL Server for this project: the TDS side of one client connection (packets,
 ' PRELOGIN, LOGIN7, SQL batches, RPC sp_executesql, transaction requests, results, errors).
-Imports System.Globalization
-Imports System.IO
-Imports System.Net.Sockets
-Imports System.Numerics
-Imports System.Text
-Imports System.Text.RegularExpressions
-Imports Microsoft.Data.Sqlite
 
 Class TdsSession
     ' SQL_Latin1_General_CP1_CI_AS: LCID 0x409, sort id 52 (code page 1252)

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports Framework = AspNetMaker9_Travel_System_Centralized
 
 ' The connection class against the running SQL Server stand-in

@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Text.RegularExpressions
-
 ' The About entry's edit page with its translation grid: the entry and its rows are saved in one transaction
 Public Class DetailGridTests
     Private Const EditPage As String = "Company_Aboutedit.aspx?AboutID={0}&showdetail=Company_AboutDictionary"

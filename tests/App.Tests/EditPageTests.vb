@@ -1,4 +1,3 @@
-Imports System.Net
 Imports Framework = AspNetMaker9_Travel_System_Centralized
 
 ' Company_Aboutedit.aspx through the running site (About 1 is shown, About 4 is changed)

@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Text.RegularExpressions
-
 ' The FlightCompanyDictionary list page through the running site; each test keeps to its own
 ' FlightCompany (data.sql: 25 rows of 1, 2 rows of 2, none of 3, 4 and 5)
 Public Class ListPageTests

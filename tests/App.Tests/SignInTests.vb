@@ -1,5 +1,3 @@
-Imports System.Net
-
 ' Sign-in through the running site
 Public Class SignInTests
 

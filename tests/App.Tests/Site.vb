@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Text.RegularExpressions
-
 ' The tests share one site and database: one at a time
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
