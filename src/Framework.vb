@@ -440,9 +440,10 @@ Partial Public Class AspNetMaker9_Travel_System_Centralized
             Return row
         End Function
 
+        ' Read to the end on the main connection (nothing stays open there, so no connection of its own)
         Public Function GetRows(ByVal sql As String) As ArrayList
             Dim rows As New ArrayList()
-            Using dr As SqlDataReader = GetDataReader(sql)
+            Using dr As SqlDataReader = GetCommand(sql, Nothing).ExecuteReader()
                 While dr.Read()
                     rows.Add(GetRow(dr))
                 End While
