@@ -971,7 +971,7 @@ Partial Public Class Company_Aboutedit
                     Company_About.Sort.SetDbValue(rsnew, Company_About.Sort.CurrentValue, System.DBNull.Value, Company_About.Sort.ReadOnly)
 
                     ' Field Show
-                    Company_About.Show.SetDbValue(rsnew, If(Company_About.Show.CurrentValue <> "" AndAlso Not IsDBNull(Company_About.Show.CurrentValue), True, False), System.DBNull.Value, Company_About.Show.ReadOnly)
+                    Company_About.Show.SetDbValue(rsnew, ew_ConvertToBool(Company_About.Show.CurrentValue), System.DBNull.Value, Company_About.Show.ReadOnly)
 
                     ' Field ApplicationIDs
                     Company_About.ApplicationIDs.SetDbValue(rsnew, Company_About.ApplicationIDs.CurrentValue, System.DBNull.Value, Company_About.ApplicationIDs.ReadOnly)

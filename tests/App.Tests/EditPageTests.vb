@@ -63,4 +63,15 @@ Public Class EditPageTests
         Assert.Contains("Update succeeded", Site.Text(s.Get("Company_Aboutedit.aspx?AboutID=4")))
         Assert.DoesNotContain("Update succeeded", Site.Text(s.Get("Company_Aboutedit.aspx?AboutID=4")))
     End Sub
+
+    <Fact>
+    Public Sub ShowTakesTheYesAndNoOptionValues()
+        Dim s = Site.SignedIn()
+        For Each value In {"1", "0"}
+            Dim posted = Form("About 4", "4")
+            posted.Add(New KeyValuePair(Of String, String)("x_Show", value))
+            s.Post("Company_Aboutedit.aspx?AboutID=4", posted)
+            Assert.Equal(value = "1", Stored()("Show"))
+        Next
+    End Sub
 End Class
