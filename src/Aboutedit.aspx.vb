@@ -924,9 +924,7 @@ Partial Public Class Company_Aboutedit
         ' Update record based on key values
         Public Function EditRow() As Boolean
             Dim bEditRow As Boolean = False
-            Dim rsusr As SqlDataReader
             Dim rs As SqlDataReader = Nothing
-            rsusr = Nothing
             Dim rsnew As OrderedDictionary
             Dim rsold As OrderedDictionary = Nothing
             rsnew = New OrderedDictionary()

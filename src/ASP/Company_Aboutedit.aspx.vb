@@ -49,7 +49,7 @@ Public Class Company_Aboutedit
         __w.Write(Language.Phrase("Edit"))
         __w.Write("&nbsp;")
         __w.Write(Language.Phrase("TblTypeTABLE"))
-        __w.Write(CType(Company_About, cTable).TableCaption)
+        __w.Write(Company_About.TableCaption)
         __w.Write("</p>" & vbCrLf & "<p class=""aspnetmaker""><a href=""")
         __w.Write(Company_About.ReturnUrl)
         __w.Write(""">")
@@ -62,7 +62,7 @@ Public Class Company_Aboutedit
         Dim detailQuery As String
         If Company_About.CompanyID.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_CompanyID""")
-            __w.Write(CType(Company_About, cTable).RowAttributes)
+            __w.Write(Company_About.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company_About.CompanyID.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -97,7 +97,7 @@ Public Class Company_Aboutedit
         End If
         If Company_About.Title_Unused.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Title_Unused""")
-            __w.Write(CType(Company_About, cTable).RowAttributes)
+            __w.Write(Company_About.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company_About.Title_Unused.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))
@@ -113,7 +113,7 @@ Public Class Company_Aboutedit
         End If
         If Company_About.Sort.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Sort""")
-            __w.Write(CType(Company_About, cTable).RowAttributes)
+            __w.Write(Company_About.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company_About.Sort.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -128,7 +128,7 @@ Public Class Company_Aboutedit
         End If
         If Company_About.Show.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_Show""")
-            __w.Write(CType(Company_About, cTable).RowAttributes)
+            __w.Write(Company_About.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company_About.Show.FldCaption)
             __w.Write("</td>" & vbCrLf & vbTab & vbTab & "<td")
@@ -148,7 +148,7 @@ Public Class Company_Aboutedit
         End If
         If Company_About.ApplicationIDs.Visible Then
             __w.Write(vbCrLf & vbTab & "<tr id=""r_ApplicationIDs""")
-            __w.Write(CType(Company_About, cTable).RowAttributes)
+            __w.Write(Company_About.RowAttributes)
             __w.Write(">" & vbCrLf & vbTab & vbTab & "<td class=""ewTableHeader"">")
             __w.Write(Company_About.ApplicationIDs.FldCaption)
             __w.Write(Language.Phrase("FieldRequiredIndicator"))

@@ -56,7 +56,7 @@ Namespace ASP
         Private Sub __BuildControlContent(ByVal __ctrl As System.Web.UI.Control)
             Dim __ctrl1 As FlightCompanymaster
             __ctrl1 = Me.__BuildControlMasterTable_FlightCompany()
-            Dim __parser As System.Web.UI.IParserAccessor = CType(__ctrl, System.Web.UI.IParserAccessor)
+            Dim __parser As System.Web.UI.IParserAccessor = __ctrl
             __parser.AddParsedSubObject(__ctrl1)
             __ctrl.SetRenderMethodDelegate(New System.Web.UI.RenderMethod(AddressOf Me.__RenderContent))
         End Sub
@@ -1274,7 +1274,7 @@ Namespace ASP
             ' The Content template fills the master page placeholder of the same name, and
             ' __BuildControlContent builds it.
             Me.AddContentTemplate("Content", New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf Me.__BuildControlContent)))
-            Dim __parser As System.Web.UI.IParserAccessor = CType(__ctrl, System.Web.UI.IParserAccessor)
+            Dim __parser As System.Web.UI.IParserAccessor = __ctrl
             __parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbCrLf))
         End Sub
 
