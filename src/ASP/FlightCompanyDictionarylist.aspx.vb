@@ -514,8 +514,8 @@ Namespace ASP
                     FlightCompanyDictionary_list.StopRec = FlightCompanyDictionary.GridAddRowCount
                 End If
                 ' ResetAttrs clears attributes left from earlier rendering before this RenderRow
-                ' call with RowType 6 runs.
-                FlightCompanyDictionary.RowType = 6
+                ' call with EW_ROWTYPE_AGGREGATEINIT runs.
+                FlightCompanyDictionary.RowType = EW_ROWTYPE_AGGREGATEINIT
                 FlightCompanyDictionary.ResetAttrs()
                 FlightCompanyDictionary_list.RenderRow()
                 ' RowCnt counts rows written on this page and numbers the `_row_N` anchors.
@@ -560,11 +560,11 @@ Namespace ASP
                         Else
                             FlightCompanyDictionary_list.LoadRowValues(FlightCompanyDictionary_list.Recordset)
                         End If
-                        ' RowType 1 renders each cell read-only through ListViewValue. Type 2
-                        ' renders insert inputs with `o` old-value fields, and type 3 renders edit
-                        ' inputs.
-                        FlightCompanyDictionary.RowType = 1
-                        If FlightCompanyDictionary.CurrentAction = "gridadd" Then FlightCompanyDictionary.RowType = 2
+                        ' A view row renders each cell read-only through ListViewValue. An add row
+                        ' renders insert inputs with `o` old-value fields, and an edit row renders
+                        ' edit inputs.
+                        FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW
+                        If FlightCompanyDictionary.CurrentAction = "gridadd" Then FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD
                         ' Posted values are put back only when the insert was cancelled and the
                         ' row is not marked as blank. This way a failed grid insert shows what the
                         ' user typed.
@@ -574,24 +574,24 @@ Namespace ASP
                         If FlightCompanyDictionary.CurrentAction = "gridedit" Then
                             If FlightCompanyDictionary.EventCancelled Then FlightCompanyDictionary_list.RestoreCurrentRowFormValues(FlightCompanyDictionary_list.RowIndex)
                             ' Inside gridedit, rows whose action is "insert" are rendered as new
-                            ' rows (RowType 2). Every other row is rendered as an edit row
-                            ' (RowType 3).
+                            ' rows (EW_ROWTYPE_ADD). Every other row is rendered as an edit row
+                            ' (EW_ROWTYPE_EDIT).
                             If FlightCompanyDictionary_list.RowAction = "insert" Then
-                                FlightCompanyDictionary.RowType = 2
+                                FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD
                             Else
-                                FlightCompanyDictionary.RowType = 3
+                                FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT
                             End If
                         End If
                         If FlightCompanyDictionary.CurrentAction = "gridedit" Then
-                            If FlightCompanyDictionary.RowType = 3 OrElse FlightCompanyDictionary.RowType = 2 Then
+                            If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT OrElse FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                 If FlightCompanyDictionary.EventCancelled Then FlightCompanyDictionary_list.RestoreCurrentRowFormValues(FlightCompanyDictionary_list.RowIndex)
                             End If
                         End If
-                        ' EditRowCnt counts only rows rendered for editing (RowType 3).
-                        If FlightCompanyDictionary.RowType = 3 Then
+                        ' EditRowCnt counts only rows rendered for editing (EW_ROWTYPE_EDIT).
+                        If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then
                             FlightCompanyDictionary_list.EditRowCnt += 1
                         End If
-                        If FlightCompanyDictionary.RowType = 2 OrElse FlightCompanyDictionary.RowType = 3 Then
+                        If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD OrElse FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then
                             ' For an inline "edit" action the row is flagged with `this.edit=true`
                             ' and given the edit-row class. Other input rows get the plain mouse
                             ' handlers.
@@ -629,7 +629,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(FlightCompanyDictionary.FlightCompanyID.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     ' A non-empty SessionValue means the list is limited to one
                                     ' parent company. New rows then take that company's id from a
                                     ' hidden field instead of a text box.
@@ -665,7 +665,7 @@ Namespace ASP
                                 ' In edit rows FlightCompanyID is hidden in both branches, so the
                                 ' parent company cannot be changed from this grid. Only insert
                                 ' rows without a session value get a text box for it.
-                                If FlightCompanyDictionary.RowType = 3 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     If AspNetMaker9_Travel_System_Centralized.ew_NotEmpty(FlightCompanyDictionary.FlightCompanyID.SessionValue) Then
                                         __w.Write(vbCrLf & "<input type=""hidden"" id=""x")
                                         __w.Write(FlightCompanyDictionary_list.RowIndex)
@@ -684,7 +684,7 @@ Namespace ASP
                                         __w.Write(""" />" & vbCrLf)
                                     End If
                                 End If
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.FlightCompanyID.ViewAttributes)
                                     __w.Write(">")
@@ -700,7 +700,7 @@ Namespace ASP
                                 __w.Write(""" id=""")
                                 __w.Write(FlightCompanyDictionary_list.PageObjName & "_row_" & FlightCompanyDictionary_list.RowCnt)
                                 __w.Write("""></a>" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "<input type=""hidden"" name=""o")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_DictionaryID"" id=""o")
@@ -709,7 +709,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.DictionaryID.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<input type=""hidden"" name=""x")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_DictionaryID"" id=""x")
@@ -724,7 +724,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(FlightCompanyDictionary.LanguageID.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "<input type=""text"" name=""x")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_LanguageID"" id=""x")
@@ -741,7 +741,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.LanguageID.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<input type=""text"" name=""x")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_LanguageID"" id=""x")
@@ -752,7 +752,7 @@ Namespace ASP
                                     __w.Write(FlightCompanyDictionary.LanguageID.EditAttributes)
                                     __w.Write(" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.LanguageID.ViewAttributes)
                                     __w.Write(">")
@@ -765,7 +765,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(FlightCompanyDictionary.zName.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     ' zName is edited in a 35×4 textarea. Its old value travels in
                                     ' a hidden input, so ew_HtmlEncode is applied to it there.
                                     __w.Write(vbCrLf & "<textarea name=""x")
@@ -784,7 +784,7 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.zName.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then
                                     __w.Write(vbCrLf & "<textarea name=""x")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_zName"" id=""x")
@@ -795,7 +795,7 @@ Namespace ASP
                                     __w.Write(FlightCompanyDictionary.zName.EditValue)
                                     __w.Write("</textarea>" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.zName.ViewAttributes)
                                     __w.Write(">")
@@ -811,7 +811,7 @@ Namespace ASP
                                 ' The audit columns UserID_Add, Date_Add, UserID_Edit and
                                 ' Date_Edit have no input in insert or edit rows. Insert rows post
                                 ' only their old values back.
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "&nbsp;" & vbCrLf & "<input type=""hidden"" name=""o")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_UserID_Add"" id=""o")
@@ -820,8 +820,8 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.UserID_Add.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.UserID_Add.ViewAttributes)
                                     __w.Write(">")
@@ -834,7 +834,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(FlightCompanyDictionary.Date_Add.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     ' `fo` holds the old date formatted with ew_FormatDateTime,
                                     ' next to the raw old value in `o`.
                                     __w.Write(vbCrLf & "&nbsp;" & vbCrLf & "<input type=""hidden"" name=""fo")
@@ -851,8 +851,8 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.Date_Add.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.Date_Add.ViewAttributes)
                                     __w.Write(">")
@@ -865,7 +865,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(FlightCompanyDictionary.UserID_Edit.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "&nbsp;" & vbCrLf & "<input type=""hidden"" name=""o")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_UserID_Edit"" id=""o")
@@ -874,8 +874,8 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.UserID_Edit.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.UserID_Edit.ViewAttributes)
                                     __w.Write(">")
@@ -888,7 +888,7 @@ Namespace ASP
                                 __w.Write(vbCrLf & vbTab & vbTab & "<td")
                                 __w.Write(FlightCompanyDictionary.Date_Edit.CellAttributes)
                                 __w.Write(">" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 2 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD Then
                                     __w.Write(vbCrLf & "&nbsp;" & vbCrLf & "<input type=""hidden"" name=""fo")
                                     __w.Write(FlightCompanyDictionary_list.RowIndex)
                                     __w.Write("_Date_Edit"" id=""fo")
@@ -903,8 +903,8 @@ Namespace ASP
                                     __w.Write(AspNetMaker9_Travel_System_Centralized.ew_HtmlEncode(FlightCompanyDictionary.Date_Edit.OldValue))
                                     __w.Write(""" />" & vbCrLf)
                                 End If
-                                If FlightCompanyDictionary.RowType = 3 Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
-                                If FlightCompanyDictionary.RowType = 1 Then
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_EDIT Then __w.Write(vbCrLf & "&nbsp;" & vbCrLf)
+                                If FlightCompanyDictionary.RowType = EW_ROWTYPE_VIEW Then
                                     __w.Write(vbCrLf & "<div")
                                     __w.Write(FlightCompanyDictionary.Date_Edit.ViewAttributes)
                                     __w.Write(">")
@@ -936,7 +936,7 @@ Namespace ASP
                         FlightCompanyDictionary.RowAttrs("id") = "r" & FlightCompanyDictionary_list.RowIndex & "_FlightCompanyDictionary"
                     End If
                     ' The template is always rendered as an insert row.
-                    FlightCompanyDictionary.RowType = 2
+                    FlightCompanyDictionary.RowType = EW_ROWTYPE_ADD
                     FlightCompanyDictionary_list.RenderRow()
                     FlightCompanyDictionary_list.RenderListOptions()
                     FlightCompanyDictionary.RowAttrs("id") = "r0_FlightCompanyDictionary"
