@@ -20,7 +20,7 @@ Partial Public Class Company_Aboutedit
         Session("EW_FORM_VALUES") = FormValues
         CurrentPage = Company_About_edit
         Company_About_edit.Page_Init()
-        ' Buffering keeps output unsent, so Page_Terminate can still clear it and redirect at 318.
+        ' Buffering keeps output unsent, so Page_Terminate can still clear it and redirect.
         Response.Buffer = True
         ew_Header(False)
         Company_About_edit.Page_Main()
@@ -454,7 +454,7 @@ Partial Public Class Company_Aboutedit
                 Company_About.Date_Add.FormValue = Me.ObjForm.GetValue("x_Date_Add")
                 If Me.ObjForm.HasValue("x_Date_Add") Then
                     ' Posted dates are unformatted with the same code (11) that RenderRow uses to
-                    ' format them at 633, so a value round-trips through the form unchanged.
+                    ' format them, so a value round-trips through the form unchanged.
                     Company_About.Date_Add.CurrentValue = ew_UnformatDateTime(Company_About.Date_Add.CurrentValue, 11)
                 End If
             End If
@@ -534,8 +534,8 @@ Partial Public Class Company_Aboutedit
             Company_About.CompanyID.DbValue = rsnew("CompanyID")
             Company_About.Title_Unused.DbValue = rsnew("Title_Unused")
             Company_About.Sort.DbValue = rsnew("Sort")
-            ' The bit column is normalised to the strings "1" and "0", so the comparison at 568
-            ' and the radio values match it.
+            ' The bit column is normalised to the strings "1" and "0", so the comparison in RenderRow
+            ' and the Show option values match it.
             Company_About.Show.DbValue = IIf(ew_ConvertToBool(rsnew("Show")), "1", "0")
             Company_About.ApplicationIDs.DbValue = rsnew("ApplicationIDs")
             Company_About.UserID_Add.DbValue = rsnew("UserID_Add")
@@ -576,7 +576,7 @@ Partial Public Class Company_Aboutedit
                     sSqlWrk = "SELECT [Name_Unused] FROM [dbo].[Company]"
                     sWhereWrk = ""
                     ' View and edit lookups both exclude companies with a negative CompanyID. Keep
-                    ' 719 in step.
+                    ' the two in step.
                     sLookupTblFilter = "[CompanyID] >= 0"
                     If ew_NotEmpty(sLookupTblFilter) Then
                         If sWhereWrk <> "" Then sWhereWrk &= " AND "
@@ -635,7 +635,7 @@ Partial Public Class Company_Aboutedit
                     sSqlWrk = "SELECT DISTINCT dbo.Application.ApplicationName AS [ApplicationName] FROM dbo.Application INNER JOIN dbo.CompanyApplicationServices ON dbo.Application.ApplicationID = dbo.CompanyApplicationServices.ApplicationID"
                     sWhereWrk = "(dbo.CompanyApplicationServices.IsPaid = 1)"
                     ' Only paid applications flagged Show_About for the company given by
-                    ' CurrentParentUserID() are listed. The edit list at 763 uses the same rule,
+                    ' CurrentParentUserID() are listed. The edit list in RenderRow uses the same rule,
                     ' and the two must stay in step.
                     sLookupTblFilter = "[Show_About] = 1 and [CompanyID] =" + CurrentParentUserID()
                     If ew_NotEmpty(sLookupTblFilter) Then
@@ -808,7 +808,7 @@ Partial Public Class Company_Aboutedit
                 Company_About.Show.EditCustomAttributes = ""
                 alwrk = New ArrayList()
                 odwrk = New OrderedDictionary()
-                ' Show options post "1" or "0", matching the values LoadRowValues gives at 500.
+                ' Show options post "1" or "0", matching the values LoadRowValues gives.
                 ' The text falls back to Yes/No when no tag caption is set.
                 odwrk.Add("0", "1")
                 odwrk.Add("1", IIf(ew_NotEmpty(Company_About.Show.FldTagCaption(1)), Company_About.Show.FldTagCaption(1), "Yes"))
@@ -934,8 +934,7 @@ Partial Public Class Company_Aboutedit
             Company_About.CurrentFilter = sFilter
             Dim sSql As String = Company_About.SQL
             Try
-                ' This reader is not the temp reader, so every path below must close it itself
-                ' (873, 877, 912, 915).
+                ' This reader is not the temp reader, so every path below must close it itself.
                 rs = Conn.GetDataReader(sSql)
             Catch exResult As Exception
                 Me.FailureMessage = exResult.Message
@@ -949,8 +948,8 @@ Partial Public Class Company_Aboutedit
                 Return False
             Else
                 ' A transaction is opened only when a detail table is active, so the master row
-                ' and the translation grid commit or roll back together. The condition at 934 must
-                ' stay identical, or a transaction is left open or never begun.
+                ' and the translation grid commit or roll back together. The commit condition below
+                ' must stay identical, or a transaction is left open or never begun.
                 If ew_NotEmpty(Company_About.CurrentDetailTable) Then
                     Conn.BeginTrans()
                 End If
